@@ -30,6 +30,13 @@ Partial Module modMain
     Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
     Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
 
+    'キー、表示文字、読み
+    Public Structure KeyChara
+        Dim Key As Keys
+        Dim View As String
+        Dim Yomi As String
+    End Structure
+
     Public KeyVal() As KeyChara
     Public Sub KeyValSet()
         ' This makes 51 slots (0 to 50), but only 0 to 47 are filled. Entries 48 to 50 keep
