@@ -184,7 +184,7 @@ ErrorHandler:
                         spTxt = "背景色を、" & ColorP(crPanel_Color).ToString & "で登録しました。。"
                         If e.KeyData = Keys.Return Then
                             nPosition = 0
-                            Speech_Talk(sTmp, True, 0)
+                            Speech_Talk(spTxt, True, 0)
                             PlaySound("MySpeech.wav", 1)
                             ' frmMenu's Load rebuilds its list with the newly saved size and
                             ' colours.

@@ -83,7 +83,7 @@ Public Class frmMenu
                 ' Items are told apart by their text, so a renamed entry must be renamed here too.
                 If listMenu.Text = "終了" Then
                     sTmp = "システムを終了します。お疲れさまでした。"
-                    If Speech_Talk(listMenu.Text, True, 0) = False Then Exit Sub
+                    If Speech_Talk(sTmp, True, 0) = False Then Exit Sub
                     If PlaySound("MySpeech.wav", 1) = False Then Exit Sub
                     Me.Close()
                 ElseIf listMenu.Text = "環境設定" Then
