@@ -29,7 +29,6 @@ Partial Class frmMenu
         '
         Me.listMenu.Dock = System.Windows.Forms.DockStyle.Fill
         Me.listMenu.FormattingEnabled = True
-        Me.listMenu.ItemHeight = 12
         Me.listMenu.Location = New System.Drawing.Point(0, 0)
         Me.listMenu.Name = "listMenu"
         Me.listMenu.Size = New System.Drawing.Size(765, 460)
