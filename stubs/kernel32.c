@@ -76,16 +76,14 @@ int GetPrivateProfileStringA(const char *section, const char *key, const char *d
 
     for (const char *line = text, *end; *line; line = end) {
         end = line_end(line);
-        switch (parse_line(line, end, name, sizeof name, &value, &value_end)) {
-        case 1:
+        int kind = parse_line(line, end, name, sizeof name, &value, &value_end);
+
+        if (kind == 1) {
             in_section = strcasecmp(name, section) == 0;
+        } else if (kind == 2 && in_section && strcasecmp(name, key) == 0) {
+            found = value;
+            found_end = value_end;
             break;
-        case 2:
-            if (in_section && strcasecmp(name, key) == 0) {
-                found = value;
-                found_end = value_end;
-                end = "";
-            }
         }
     }
     length = found_end - found;

@@ -55,7 +55,7 @@ Public MustInherit Class FormTest
 
     ''' <summary>Moves the menu down to the item with this text and presses Return on it.</summary>
     Protected Sub Choose(ByVal menu As frmMenu, ByVal item As String)
-        Do While menu.listMenu.Text <> item
+        Do While menu.listMenu.Text <> item And menu.listMenu.SelectedIndex < menu.listMenu.Items.Count - 1
             Press(menu.listMenu, Keys.Space)
         Loop
         Press(menu.listMenu, Keys.Return)
