@@ -87,8 +87,6 @@ Public Class frmData
         lblData.ForeColor = ColorP(crMoji_Color)
         lblData.BackColor = ColorP(crPanel_Color)
         nQues = -1
-        nCnt = 0
-        nOK = 0
     End Sub
 
     ''' <summary>
