@@ -49,7 +49,7 @@ Public Class frmEdit
             ' Tag holds the working colour index that Space cycles.
             lblData.Tag = crMoji_Color
             lblData.Refresh()
-            sTmp = sTmp & "現在サイズは," & ColorP(crMoji_Color).ToString & "が設定されています。"
+            sTmp = sTmp & "現在文字色は," & ColorP(crMoji_Color).ToString & "が設定されています。"
             If Speech_Talk(spTxt & sTmp, True, 0) = False Then Exit Sub
             If PlaySound("MySpeech.wav", 0) = False Then Exit Sub
         ElseIf nPosition = 2 Then
@@ -62,7 +62,7 @@ Public Class frmEdit
             lblData.BackColor = ColorP(crPanel_Color)
             lblData.Tag = crPanel_Color
             lblData.Refresh()
-            sTmp = sTmp & "現在サイズは," & ColorP(crPanel_Color).ToString & "が設定されています。"
+            sTmp = sTmp & "現在背景色は," & ColorP(crPanel_Color).ToString & "が設定されています。"
             If Speech_Talk(spTxt & sTmp, True, 0) = False Then Exit Sub
             If PlaySound("MySpeech.wav", 0) = False Then Exit Sub
         End If
