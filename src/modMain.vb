@@ -260,11 +260,11 @@ Partial Module modMain
     ''' waveファイルの再生
     ''' </summary>
     ''' <param name="waveFile">waveファイル</param>
-    ''' <param name="moveflg">再生種別</param>
-    Public Function PlaySound(ByVal waveFile As String, ByVal moveflg As Byte) As Boolean
-        ' Any error, such as a missing file, jumps to L0 and returns False. The player may already
-        ' be assigned by then, so the next call will stop it.
-        On Error GoTo L0
+    ''' <param name="playMode">再生種別</param>
+    Public Function PlaySound(ByVal waveFile As String, ByVal playMode As Byte) As Boolean
+        ' Any error, such as a missing file, jumps to ErrorHandler and returns False. The player may
+        ' already be assigned by then, so the next call will stop it.
+        On Error GoTo ErrorHandler
         Dim fstr As String
         Dim nRtn As Boolean = True
 
@@ -278,11 +278,11 @@ Partial Module modMain
             player = New System.Media.SoundPlayer(fstr & "\" & waveFile)
             ' 1 blocks until the sound ends. 2 loops until StopSound is called. Any other value
             ' plays on a worker thread and returns at once.
-            If moveflg = 1 Then
+            If playMode = 1 Then
                 'Load the sound and play it until it's finished.
                 player.PlaySync()
             Else
-                If moveflg = 2 Then
+                If playMode = 2 Then
                     player.PlayLooping()
                 Else
                     'On a separate worker thread, load the sound and play it.
@@ -292,7 +292,7 @@ Partial Module modMain
         End If
         ' This return keeps the success path from falling into the error label below.
         Return nRtn
-L0:     'エラー
+ErrorHandler:     'エラー
         PlaySound = False
     End Function
 
@@ -315,9 +315,9 @@ L0:     'エラー
     ''' <summary>
     ''' 設定情報の書き込み
     ''' </summary>
-    ''' <param name="nPotion">書き込み位置</param>
+    ''' <param name="nPosition">書き込み位置</param>
     ''' <param name="setStr">書き込み情報</param>
-    Public Sub Seting_Set(ByVal nPotion As Byte, ByVal setStr As String)
+    Public Sub Seting_Set(ByVal nPosition As Byte, ByVal setStr As String)
         Dim RetStr As String, SecStr As String, VarStr As String
         Dim winPath As String, SavePath As String
         Dim ret As Integer
@@ -337,7 +337,7 @@ L0:     'エラー
         SecStr = "ViewType"
         ' This index-to-key table must match the one in Seting_Get. Only 0 to 3 pick a key, and
         ' any other value leaves VarStr empty.
-        Select Case nPotion
+        Select Case nPosition
             Case 0
                 VarStr = "FontSize"
             Case 1
@@ -355,8 +355,8 @@ L0:     'エラー
     ''' <summary>
     ''' 設定情報の読み込み
     ''' </summary>
-    ''' <param name="nPotion">読み込み位置</param>
-    Public Function Seting_Get(ByVal nPotion As Byte) As String
+    ''' <param name="nPosition">読み込み位置</param>
+    Public Function Seting_Get(ByVal nPosition As Byte) As String
         Dim RetStr As String, nValue As String, SecStr As String, VarStr As String
         Dim ret As Integer
         Dim winPath As String, SavePath As String
@@ -375,7 +375,7 @@ L0:     'エラー
         VarStr = ""
 
         SecStr = "ViewType"
-        Select Case nPotion
+        Select Case nPosition
             Case 0
                 VarStr = "FontSize"
             Case 1
@@ -397,7 +397,7 @@ L0:     'エラー
         ' key after the first read. The defaults are FontSize = MojiMin (50), FColor = 2, BColor =
         ' 0 and Roumaji = 0.
         If nValue = "" Then
-            Select Case nPotion
+            Select Case nPosition
                 Case 0
                     nValue = MojiMin.ToString
                 Case 1
