@@ -1,11 +1,6 @@
 Option Explicit On
 
-Imports System
-Imports System.Runtime.InteropServices
-Imports System.IO.Ports
-Imports System.Speech
-
-Partial Module modMain
+Module modMain
 
     Public crMoji_Size As Integer, crMoji_Color As Integer, crPanel_Color As Integer
     Public crRoumaji As Integer
@@ -266,13 +261,12 @@ Partial Module modMain
         ' already be assigned by then, so the next call will stop it.
         On Error GoTo ErrorHandler
         Dim fstr As String
-        Dim nRtn As Boolean = True
 
         ' While a player is held, a call only stops it and returns True. Starting a new sound
         ' takes a second call, and this holds even after a PlaySync sound has finished.
         If player IsNot Nothing Then
             StopSound()
-            Return nRtn
+            Return True
         Else
             fstr = LCase(My.Application.Info.DirectoryPath)
             player = New System.Media.SoundPlayer(fstr & "\" & waveFile)
@@ -291,7 +285,7 @@ Partial Module modMain
             End If
         End If
         ' This return keeps the success path from falling into the error label below.
-        Return nRtn
+        Return True
 ErrorHandler:     'エラー
         PlaySound = False
     End Function
@@ -318,20 +312,17 @@ ErrorHandler:     'エラー
     ''' <param name="nPosition">書き込み位置</param>
     ''' <param name="setStr">書き込み情報</param>
     Public Sub Seting_Set(ByVal nPosition As Byte, ByVal setStr As String)
-        Dim RetStr As String, SecStr As String, VarStr As String
+        Dim SecStr As String, VarStr As String
         Dim winPath As String, SavePath As String
-        Dim ret As Integer
 
         winPath = LCase(My.Application.Info.DirectoryPath)
-        SavePath = winPath & "\" & "Seting.ini"
+        SavePath = winPath & "\Seting.ini"
 
         '設定ファイルがない！！！！！
         If System.IO.File.Exists(SavePath) = False Then
             Exit Sub
         End If
 
-        RetStr = New String(CChar(" "), 1024)
-        SecStr = ""
         VarStr = ""
 
         SecStr = "ViewType"
@@ -347,7 +338,7 @@ ErrorHandler:     'エラー
             Case 3
                 VarStr = "Roumaji"
         End Select
-        ret = WritePrivateProfileString(SecStr, VarStr, setStr, SavePath)
+        WritePrivateProfileString(SecStr, VarStr, setStr, SavePath)
 
     End Sub
 
@@ -358,20 +349,17 @@ ErrorHandler:     'エラー
     ''' <param name="nPosition">読み込み位置</param>
     Public Function Seting_Get(ByVal nPosition As Byte) As String
         Dim RetStr As String, nValue As String, SecStr As String, VarStr As String
-        Dim ret As Integer
         Dim winPath As String, SavePath As String
-        Dim RtnStr As String = ""
 
         winPath = LCase(My.Application.Info.DirectoryPath)
-        SavePath = winPath & "\" & "Seting.ini"
+        SavePath = winPath & "\Seting.ini"
 
         '設定ファイルがない！！！！！
         If System.IO.File.Exists(SavePath) = False Then
             Seting_Get = ""
         End If
 
-        RetStr = New String(CChar(" "), 1024)
-        SecStr = ""
+        RetStr = New String(" "c, 1024)
         VarStr = ""
 
         SecStr = "ViewType"
@@ -386,7 +374,7 @@ ErrorHandler:     'エラー
                 VarStr = "Roumaji"
         End Select
 
-        ret = GetPrivateProfileString(SecStr, VarStr, "", RetStr, RetStr.Length, SavePath)
+        GetPrivateProfileString(SecStr, VarStr, "", RetStr, RetStr.Length, SavePath)
         ' The API writes the value into the 1024-space buffer and ends it with a null, so only the
         ' text before the first null is the setting. Values longer than 1023 characters come back
         ' cut short.
@@ -401,20 +389,18 @@ ErrorHandler:     'エラー
                 Case 0
                     nValue = MojiMin.ToString
                 Case 1
-                    nValue = CStr(2)
+                    nValue = "2"
                 Case 2
-                    nValue = CStr(0)
+                    nValue = "0"
                 Case 3
-                    nValue = CStr(0)
+                    nValue = "0"
             End Select
 
             '設定情報の書き込み
-            SavePath = winPath & "\" & "Seting.ini"
-            ret = WritePrivateProfileString(SecStr, VarStr, nValue, SavePath)
+            WritePrivateProfileString(SecStr, VarStr, nValue, SavePath)
         End If
 
-        RtnStr = nValue
-        Return RtnStr
+        Return nValue
     End Function
 
 
