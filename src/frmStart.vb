@@ -67,10 +67,10 @@ Public Class frmStart
                 Else
 
                     '環境設定の実行
-                    crMoji_Size = CInt(CLng(Seting_Get(0)))
-                    crMoji_Color = CInt(CLng(Seting_Get(1)))
-                    crPanel_Color = CInt(CLng(Seting_Get(2)))
-                    crRoumaji = CInt(CLng(Seting_Get(3)))
+                    crMoji_Size = CInt(Seting_Get(0))
+                    crMoji_Color = CInt(Seting_Get(1))
+                    crPanel_Color = CInt(Seting_Get(2))
+                    crRoumaji = CInt(Seting_Get(3))
 
                     MenuMode = 0
                     MenuMainModo = 0
@@ -91,32 +91,24 @@ Public Class frmStart
 
         'フォームが表示された後のイベント
         '-----------------------------------------------------------------------------------
-        Dim Mee As String
-        Dim TimeW As Boolean
-
-        Mee = ""
+        Dim sTmp As String
 
         'システムが起動いたしました。
         PictureBox1.Refresh()
         PictureBox2.Refresh()
         Label2.Refresh()
 
-        TimeW = True
-
-        Mee = "　このシステムは、視覚障害者用タイピングソフトです。"
-        Mee = Mee & vbCr & vbCr & "　このシステムでは、問題文を音声で読み上げますので、パソコンスピーカーの音量調整と、ナレーターなどスクリーンリーダーソフトを終了させてからご利用下さい。"
-        Mee = Mee & vbCr & vbCr & "　準備が出来ましたら「エンターキー」を押して下さい。"
-        Mee = Mee & vbCr & vbCr & "　なお、調整をおこなってもこの音声が聞こえない場合は、このシステムの利用は出来ませんので、「エスケープ」を押し、システムを終了させて下さい。"
-        lblStart.Text = Mee
+        sTmp = "　このシステムは、視覚障害者用タイピングソフトです。"
+        sTmp = sTmp & vbCr & vbCr & "　このシステムでは、問題文を音声で読み上げますので、パソコンスピーカーの音量調整と、ナレーターなどスクリーンリーダーソフトを終了させてからご利用下さい。"
+        sTmp = sTmp & vbCr & vbCr & "　準備が出来ましたら「エンターキー」を押して下さい。"
+        sTmp = sTmp & vbCr & vbCr & "　なお、調整をおこなってもこの音声が聞こえない場合は、このシステムの利用は出来ませんので、「エスケープ」を押し、システムを終了させて下さい。"
+        lblStart.Text = sTmp
         lblStart.Refresh()
 
         ' Speech_Talk returning False, or PlaySound failing, falls through to L_ERROR; only full
-        ' success reaches Exit Sub. The WAV is played only while TimeW is still True.
-        If Speech_Talk(Mee, TimeW, 0) = True Then
-            Select Case TimeW
-                Case True
-                    If PlaySound("MySpeech.wav", 0) = False Then GoTo L_ERROR
-            End Select
+        ' success reaches Exit Sub.
+        If Speech_Talk(sTmp, True, 0) = True Then
+            If PlaySound("MySpeech.wav", 0) = False Then GoTo L_ERROR
             Exit Sub
         End If
 
