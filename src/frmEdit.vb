@@ -92,7 +92,6 @@ ErrorHandler:
         Dim sTmp As String = ""
         Dim lVal As Long
         Dim lId, lBg As Long
-        Dim nVal As Byte
 
 
         Select Case nPosition
@@ -103,8 +102,8 @@ ErrorHandler:
                         lVal = CLng(lblData.Text)
                         ' Limits are checked for equality, so stepping by 10 relies on the stored
                         ' size lying on the 50 to 250 grid.
-                        If lVal = 250 Then
-                            sTmp = "現在、文字サイズは、最大値の" & 250 & "が設定されています。これ以上大きくする事は出来ません。"
+                        If lVal = MojiMax Then
+                            sTmp = "現在、文字サイズは、最大値の" & MojiMax & "が設定されています。これ以上大きくする事は出来ません。"
                         Else
                             lVal = lVal + 10
                             lblData.Font = New Font("MSゴシック", lVal)
@@ -115,8 +114,8 @@ ErrorHandler:
                         PlaySound("MySpeech.wav", 0)
                     Case Keys.Escape
                         lVal = CLng(lblData.Text)
-                        If lVal = 50 Then
-                            sTmp = "現在、文字サイズは、最小値の" & 50 & "が設定されています。これ以上小さくする事は出来ません。"
+                        If lVal = MojiMin Then
+                            sTmp = "現在、文字サイズは、最小値の" & MojiMin & "が設定されています。これ以上小さくする事は出来ません。"
                         Else
                             lVal = lVal - 10
                             lblData.Font = New Font("MSゴシック", lVal)
