@@ -1,5 +1,3 @@
-Imports SpeechLib
-
 ''' <summary>
 ''' Two-level spoken menu. MenuMode 0 shows the main list, and MenuMode 1 shows the drill list for
 ''' the main entry held in MenuMainModo.
@@ -141,7 +139,6 @@ ErrorHandler:
         Dim sNA, sNB, sNC, sND As Long
         Dim sFile As String
         Dim sName As String
-        Dim lBuff As Integer
 
         sTmp = ""
         sName = My.Application.Info.DirectoryPath
@@ -150,7 +147,7 @@ ErrorHandler:
         ' and only the text before it is used. A missing or blank key counts as 0.
         sVal = New String(" "c, 1024)
         sFile = sName & "\Seting.ini" 'ファイル名
-        lBuff = GetPrivateProfileString("Ques" & MenuMainModo.ToString, "SumCnt", "", sVal, sVal.Length, sFile) '累計実施回数を取得
+        GetPrivateProfileString("Ques" & MenuMainModo, "SumCnt", "", sVal, sVal.Length, sFile) '累計実施回数を取得
         sTmp2 = Trim(sVal.Substring(0, sVal.IndexOf(vbNullChar)))
         If sTmp2 = "" Then
             sNA = 0
@@ -158,8 +155,7 @@ ErrorHandler:
             sNA = CLng(sTmp2)
         End If
 
-        sFile = sName & "\Seting.ini" 'ファイル名
-        lBuff = GetPrivateProfileString("Ques" & MenuMainModo, "SumOK", "", sVal, sVal.Length, sFile) '累計正解数を取得
+        GetPrivateProfileString("Ques" & MenuMainModo, "SumOK", "", sVal, sVal.Length, sFile) '累計正解数を取得
         sTmp2 = Trim(sVal.Substring(0, sVal.IndexOf(vbNullChar)))
         If sTmp2 = "" Then
             sNB = 0
@@ -167,8 +163,7 @@ ErrorHandler:
             sNB = CLng(sTmp2)
         End If
 
-        sFile = sName & "\Seting.ini" 'ファイル名
-        lBuff = GetPrivateProfileString("Ques" & MenuMainModo, "PCnt", "", sVal, sVal.Length, sFile) '前回試行数を取得
+        GetPrivateProfileString("Ques" & MenuMainModo, "PCnt", "", sVal, sVal.Length, sFile) '前回試行数を取得
         sTmp2 = Trim(sVal.Substring(0, sVal.IndexOf(vbNullChar)))
         If sTmp2 = "" Then
             sNC = 0
@@ -176,8 +171,7 @@ ErrorHandler:
             sNC = CLng(sTmp2)
         End If
 
-        sFile = sName & "\Seting.ini" 'ファイル名
-        lBuff = GetPrivateProfileString("Ques" & MenuMainModo, "POK", "", sVal, sVal.Length, sFile) '前回正解数を取得
+        GetPrivateProfileString("Ques" & MenuMainModo, "POK", "", sVal, sVal.Length, sFile) '前回正解数を取得
         sTmp2 = Trim(sVal.Substring(0, sVal.IndexOf(vbNullChar)))
         If sTmp2 = "" Then
             sND = 0
