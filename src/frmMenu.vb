@@ -136,7 +136,7 @@ ErrorHandler:
     Private Sub SeisekiGet()
         Dim sTmp, sTmp2 As String
         Dim sVal As String
-        Dim sNA, sNB, sNC, sND As Long
+        Dim lSumCnt, lSumOK, lPCnt, lPOK As Long
         Dim sFile As String
         Dim sName As String
 
@@ -150,33 +150,33 @@ ErrorHandler:
         GetPrivateProfileString("Ques" & MenuMainModo, "SumCnt", "", sVal, sVal.Length, sFile) '累計実施回数を取得
         sTmp2 = Trim(sVal.Substring(0, sVal.IndexOf(vbNullChar)))
         If sTmp2 = "" Then
-            sNA = 0
+            lSumCnt = 0
         Else
-            sNA = CLng(sTmp2)
+            lSumCnt = CLng(sTmp2)
         End If
 
         GetPrivateProfileString("Ques" & MenuMainModo, "SumOK", "", sVal, sVal.Length, sFile) '累計正解数を取得
         sTmp2 = Trim(sVal.Substring(0, sVal.IndexOf(vbNullChar)))
         If sTmp2 = "" Then
-            sNB = 0
+            lSumOK = 0
         Else
-            sNB = CLng(sTmp2)
+            lSumOK = CLng(sTmp2)
         End If
 
         GetPrivateProfileString("Ques" & MenuMainModo, "PCnt", "", sVal, sVal.Length, sFile) '前回試行数を取得
         sTmp2 = Trim(sVal.Substring(0, sVal.IndexOf(vbNullChar)))
         If sTmp2 = "" Then
-            sNC = 0
+            lPCnt = 0
         Else
-            sNC = CLng(sTmp2)
+            lPCnt = CLng(sTmp2)
         End If
 
         GetPrivateProfileString("Ques" & MenuMainModo, "POK", "", sVal, sVal.Length, sFile) '前回正解数を取得
         sTmp2 = Trim(sVal.Substring(0, sVal.IndexOf(vbNullChar)))
         If sTmp2 = "" Then
-            sND = 0
+            lPOK = 0
         Else
-            sND = CLng(sTmp2)
+            lPOK = CLng(sTmp2)
         End If
 
         ' Only 0 to 6 reach here, since entries 7 and 8 never open a submenu.
@@ -200,15 +200,15 @@ ErrorHandler:
         sTmp = sTmp2 & "の成績ですが、"
         ' A zero last count means no practice yet, and it also keeps the next line from dividing
         ' by zero.
-        If sNC = 0 Then
+        If lPCnt = 0 Then
             sTmp = sTmp & "まだ練習を、実施していません。"
         Else
             ' CInt rounds halves to even. 15 of 20 gives 75, and 1 of 8 gives 12.5, spoken as 12.
-            sTmp = sTmp & "前回は、" & sNC & "問ちゅう、" & sND & "問の正解で、正解率" & CInt(sND / sNC * 100) & "パーセントでした。"
-            sTmp = sTmp & "これまでの累計の正解率" & CInt(sNB / sNA * 100) & "パーセントと比較すると、"
+            sTmp = sTmp & "前回は、" & lPCnt & "問ちゅう、" & lPOK & "問の正解で、正解率" & CInt(lPOK / lPCnt * 100) & "パーセントでした。"
+            sTmp = sTmp & "これまでの累計の正解率" & CInt(lSumOK / lSumCnt * 100) & "パーセントと比較すると、"
             ' Only a strictly higher last rate counts as improvement, so equal rates take the
             ' lower message. A last 15 of 20 (75) against 140 of 200 (70) takes the first.
-            If CInt(sND / sNC * 100) > CInt(sNB / sNA * 100) Then
+            If CInt(lPOK / lPCnt * 100) > CInt(lSumOK / lSumCnt * 100) Then
                 sTmp = sTmp & "正解率が上昇しており、練習の成果が出ていると思われます。これからも頑張って練習しましょう。"
             Else
                 sTmp = sTmp & "正解率が下回っています。もう一度確認訓練をおこなって下さい。"
